@@ -319,7 +319,7 @@ Public NotInheritable Class KayitDegisiklikTakibi
                 Return
             End If
 
-            Dim mesajlar As New Messages(Islemler.ApplicationName)
+            Dim mesajlar As New Messages(ObredexCommon.Islemler.ApplicationName)
             ' Only OK lets the form close. Any other answer keeps it open.
             olay.Cancel = mesajlar.Sor(mesajlar.AskCloseSave, True) <> DialogResult.OK
         Catch
