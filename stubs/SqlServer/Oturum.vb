@@ -43,7 +43,10 @@ Friend Class Oturum
                         Gonder(Rpc(veri))
                 End Select
             Loop
-        Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is SocketException
+        Catch ex As Exception
+            ' A client that goes away, or a message this stand-in cannot read, ends that session
+            ' alone.
+            If Not TypeOf ex Is IO.IOException Then Console.Error.WriteLine(ex)
         Finally
             db?.Dispose()
             istemci.Close()
@@ -227,7 +230,7 @@ Friend Class Oturum
                     If okuyucu.RecordsAffected >= 0 Then sayi = okuyucu.RecordsAffected - onceki
                 End Using
             End Using
-        Catch ex As Exception When TypeOf ex Is SqliteException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidOperationException
+        Catch ex As Exception
             y.Hata(If(TypeOf ex Is SqliteException, CType(ex, SqliteException).Message.Replace("SQLite Error " & CType(ex, SqliteException).SqliteErrorCode & ": ", ""), ex.Message))
             hata = 2
             sayi = -1
@@ -251,18 +254,19 @@ Friend Class Oturum
         Dim turler(n - 1) As Char
         Dim satirlar As New List(Of Object())
         Do
-            Dim var = okuyucu.Read()
+            Dim satirVar = okuyucu.Read()
             If satirlar.Count = 0 Then
                 For i = 0 To n - 1
                     Dim tur As String = ""
                     Try
                         tur = okuyucu.GetDataTypeName(i).ToUpperInvariant()
-                    Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ArgumentException
+                    Catch ex As Exception
+                        ' An expression with no row to look at has no type: it goes as text.
                     End Try
                     turler(i) = If(tur.Contains("INT"), "I"c, If(tur.Contains("DATE"), "D"c, "S"c))
                 Next
             End If
-            If Not var Then Exit Do
+            If Not satirVar Then Exit Do
             Dim satir(n - 1) As Object
             okuyucu.GetValues(satir)
             satirlar.Add(satir)

@@ -20,8 +20,8 @@ Module Program
         Console.WriteLine("listening on 127.0.0.1," & CType(dinleyici.LocalEndpoint, IPEndPoint).Port)
         Do
             Dim oturum As New Oturum(dinleyici.AcceptTcpClient(), klasor)
-            Dim is_ As New Thread(AddressOf oturum.Calis) With {.IsBackground = True}
-            is_.Start()
+            Dim parcacik As New Thread(AddressOf oturum.Calis) With {.IsBackground = True}
+            parcacik.Start()
         Loop
     End Function
 End Module
