@@ -8,8 +8,8 @@ Namespace My.Resources
 
         Friend ReadOnly Property InvalidFile() As Bitmap
             Get
-                Using akis = GetType(Resources).Assembly.GetManifestResourceStream("LanlaTro.InvalidFile.png")
-                    Return New Bitmap(Image.FromStream(akis))
+                Using akis = GetType(Resources).Assembly.GetManifestResourceStream("LanlaTro.InvalidFile.png"), resim = Image.FromStream(akis)
+                    Return New Bitmap(resim)
                 End Using
             End Get
         End Property
