@@ -253,24 +253,23 @@ Friend Class Oturum
         Dim n = okuyucu.FieldCount
         Dim turler(n - 1) As Char
         Dim satirlar As New List(Of Object())
-        Do
-            Dim satirVar = okuyucu.Read()
-            If satirlar.Count = 0 Then
-                For i = 0 To n - 1
-                    Dim tur As String = ""
-                    Try
-                        tur = okuyucu.GetDataTypeName(i).ToUpperInvariant()
-                    Catch ex As Exception
-                        ' An expression with no row to look at has no type: it goes as text.
-                    End Try
-                    turler(i) = If(tur.Contains("INT"), "I"c, If(tur.Contains("DATE"), "D"c, "S"c))
-                Next
-            End If
-            If Not satirVar Then Exit Do
+        ' The types are read at the first row, where an expression has one.
+        Dim satirVar = okuyucu.Read()
+        For i = 0 To n - 1
+            Dim tur As String = ""
+            Try
+                tur = okuyucu.GetDataTypeName(i).ToUpperInvariant()
+            Catch ex As Exception
+                ' An expression with no row to look at has no type: it goes as text.
+            End Try
+            turler(i) = If(tur.Contains("INT"), "I"c, If(tur.Contains("DATE"), "D"c, "S"c))
+        Next
+        While satirVar
             Dim satir(n - 1) As Object
             okuyucu.GetValues(satir)
             satirlar.Add(satir)
-        Loop
+            satirVar = okuyucu.Read()
+        End While
         y.Bayt(&H81)
         y.U16(n)
         For i = 0 To n - 1
