@@ -41,6 +41,8 @@ Module HelperList
             Try
                 prop.SetValue(obj, DonusturDeger(value, prop.PropertyType), Nothing)
             Catch
+                ' A value that cannot be converted fails the read instead of leaving the default.
+                Throw
             End Try
         Next
         Return obj
@@ -135,17 +137,20 @@ Public Module Islemler
         Try
             ' A separate connection built from the shared connection string keeps this query from
             ' changing the shared command's text or parameters.
-            Dim _Conn As New SqlConnection(ObredexCommon.Islemler.Command.Connection.ConnectionString)
-            If _Conn.State = ConnectionState.Closed Then _Conn.Open()
-            Dim _Comm As New SqlCommand
-            _Comm.Connection = _Conn
-            ' Only rows with KULFLAG=1 are listed, sorted by name, and NOLOCK reads rows other
-            ' transactions have not yet committed.
-            _Comm.CommandText = "Select KULKOD,KULADI,KULDEPARTMAN,KULMAIL FROM " & ObredexCommon.Islemler.MasterName & "..TKULDETAY WITH(NOLOCK) WHERE KULFLAG=1 ORDER BY KULADI"
-            Dim da As New SqlClient.SqlDataAdapter(_Comm)
-            Dim _Table As New DataTable
-            da.Fill(_Table)
-            Return _Table
+            Using _Conn As New SqlConnection(ObredexCommon.Islemler.Command.Connection.ConnectionString)
+                If _Conn.State = ConnectionState.Closed Then _Conn.Open()
+                Using _Comm As New SqlCommand
+                    _Comm.Connection = _Conn
+                    ' Only rows with KULFLAG=1 are listed, sorted by name, and NOLOCK reads rows other
+                    ' transactions have not yet committed.
+                    _Comm.CommandText = "Select KULKOD,KULADI,KULDEPARTMAN,KULMAIL FROM " & ObredexCommon.Islemler.MasterName & "..TKULDETAY WITH(NOLOCK) WHERE KULFLAG=1 ORDER BY KULADI"
+                    Using da As New SqlClient.SqlDataAdapter(_Comm)
+                        Dim _Table As New DataTable
+                        da.Fill(_Table)
+                        Return _Table
+                    End Using
+                End Using
+            End Using
         Catch ex As Exception
             Throw
         End Try
@@ -173,6 +178,8 @@ Public Module Islemler
         Dim _doc As TOPLANTI
         ' Id is an Integer, so the quoted literal holds only digits and an optional minus sign.
         _doc = ObredexSqlCore.sqlVeriGetirFirst(Of TOPLANTI)($"Select * FROM {ObredexCommon.Islemler.SirketName}..TTOPLANTI With(NOLOCK) WHERE TOPID='{Id}'")
+        ' An unknown Id gives Nothing, as sqlVeriGetirFirst does.
+        If _doc Is Nothing Then Return Nothing
         ' The place and participant queries both use fields of the meeting read above.
         _doc.TTOPTANYER = ObredexSqlCore.sqlVeriGetirFirst(Of TTOPTANYER)($"SELECT * FROM {ObredexCommon.Islemler.SirketName}..TTOPTANYER WITH(NOLOCK) WHERE TOPYERID='{_doc.TOPYERI}'")
         ' Participants are linked to the meeting by TOPILGFISID = TOPID.

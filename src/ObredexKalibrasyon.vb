@@ -108,24 +108,25 @@ Public Class ObredexKalibrasyon
         Public Sub New(ByVal Con As SqlClient.SqlConnection, ByVal Catalog As String)
             MyBase.New()
             Try
-                Dim Baglan As New SqlClient.SqlConnection
-                Baglan.ConnectionString = Con.ConnectionString
-                If Baglan.State = ConnectionState.Open Then
-                    Baglan.Close()
-                End If
-                Baglan.Open()
+                Using Baglan As New SqlClient.SqlConnection
+                    Baglan.ConnectionString = Con.ConnectionString
+                    If Baglan.State = ConnectionState.Open Then
+                        Baglan.Close()
+                    End If
+                    Baglan.Open()
 
-                Dim Command As New SqlClient.SqlCommand
-                Command.Connection = Baglan
-                ' Catalog is a database name joined into the text, because a name cannot be a
-                ' parameter. NOLOCK lets the read include uncommitted rows.
-                Command.CommandText = "SELECT MAKKOD id,MAKADI name,MAKSERINO serino FROM " & Catalog & "..TMAKINE WITH(NOLOCK) order by MAKKOD"
-                Dim DA As New SqlClient.SqlDataAdapter(Command)
-                DA.Fill(Me)
+                    Dim Command As New SqlClient.SqlCommand
+                    Command.Connection = Baglan
+                    ' Catalog is a database name joined into the text, because a name cannot be a
+                    ' parameter. NOLOCK lets the read include uncommitted rows.
+                    Command.CommandText = "SELECT MAKKOD id,MAKADI name,MAKSERINO serino FROM " & Catalog & "..TMAKINE WITH(NOLOCK) order by MAKKOD"
+                    Dim DA As New SqlClient.SqlDataAdapter(Command)
+                    DA.Fill(Me)
 
-                If Baglan.State = ConnectionState.Open Then
-                    Baglan.Close()
-                End If
+                    If Baglan.State = ConnectionState.Open Then
+                        Baglan.Close()
+                    End If
+                End Using
             Catch ex As Exception
 
                 Throw ex
@@ -139,23 +140,24 @@ Public Class ObredexKalibrasyon
         Public Sub New(ByVal Con As SqlClient.SqlConnection, ByVal MasterName As String)
             MyBase.New()
             Try
-                Dim Baglan As New SqlClient.SqlConnection
-                Baglan.ConnectionString = Con.ConnectionString
-                If Baglan.State = ConnectionState.Open Then
-                    Baglan.Close()
-                End If
-                Baglan.Open()
+                Using Baglan As New SqlClient.SqlConnection
+                    Baglan.ConnectionString = Con.ConnectionString
+                    If Baglan.State = ConnectionState.Open Then
+                        Baglan.Close()
+                    End If
+                    Baglan.Open()
 
-                Dim Command As New SqlClient.SqlCommand
-                Command.Connection = Baglan
-                ' MasterName is joined into the text in the same way as Catalog in Cihaz.
-                Command.CommandText = "SELECT KULKOD id,KULADI name FROM " & MasterName & "..TKULDETAY WITH(NOLOCK) order by KULKOD"
-                Dim DA As New SqlClient.SqlDataAdapter(Command)
-                DA.Fill(Me)
+                    Dim Command As New SqlClient.SqlCommand
+                    Command.Connection = Baglan
+                    ' MasterName is joined into the text in the same way as Catalog in Cihaz.
+                    Command.CommandText = "SELECT KULKOD id,KULADI name FROM " & MasterName & "..TKULDETAY WITH(NOLOCK) order by KULKOD"
+                    Dim DA As New SqlClient.SqlDataAdapter(Command)
+                    DA.Fill(Me)
 
-                If Baglan.State = ConnectionState.Open Then
-                    Baglan.Close()
-                End If
+                    If Baglan.State = ConnectionState.Open Then
+                        Baglan.Close()
+                    End If
+                End Using
             Catch ex As Exception
 
                 Throw ex

@@ -23,8 +23,8 @@ Public Module ObredexSqlCore
             '' Sorgu sonucu List<T> tipine çevriliyor, kayıt yoksa 0 elemanlı liste döner.
             Return HelperList.DataTableToList(Of T)(_Dt)
         Catch ex As Exception
-            ' Any error returns an empty list, the same as a query with no rows.
-            Return New List(Of T)
+            ' An error reaches the caller; only a query with no rows gives an empty list.
+            Throw
         End Try
     End Function
     Public Function sqlVeriGetirFirst(Of T As {Class, New})(sqlcode As String) As T
@@ -43,8 +43,8 @@ Public Module ObredexSqlCore
             '' Sorgu sonucunun ilk kaydı T tipine çevriliyor.
             Return HelperFirst.DataTableToFirst(Of T)(_Dt)
         Catch ex As Exception
-            ' Any error returns Nothing, the same as a query with no rows.
-            Return Nothing
+            ' An error reaches the caller; only a query with no rows gives Nothing.
+            Throw
         End Try
     End Function
 
@@ -66,6 +66,9 @@ Public Class ObredexToplanti
 
             Dim command As New SqlClient.SqlCommand()
             command.Connection = Baglan
+            ' The deletes and inserts are one transaction: when a step fails, the Close in Finally
+            ' rolls it back and the meeting keeps its previous set.
+            command.Transaction = Baglan.BeginTransaction()
 
             command.Parameters.AddWithValue("@TOPID", _topId)
 
@@ -98,11 +101,14 @@ SELECT CAST(SCOPE_IDENTITY() AS INT)"
                 ' loop pass resets them.
                 InsertKararIlg(item.KARARILG, command, KarariId, item.TOPKARTOPID)
             Next
+            command.Transaction.Commit()
 
             ' Returns only the last inserted decision's id, or 0 when the list is empty.
             Return KarariId
         Catch ex As Exception
             Throw ex
+        Finally
+            Baglan.Close()
         End Try
     End Function
     Public Sub InsertKararIlg(_Ilg As List(Of TOPKARARILG), Command As SqlClient.SqlCommand, _kararId As Integer, _topId As Integer)
@@ -115,7 +121,8 @@ VALUES(@KARILGKARID,'0',@KARILGKOD,@KARTOPID)"
                 Command.Parameters.AddWithValue("@KARILGKARID", _kararId)
                 ' A Nothing code is sent as DBNull.Value so the column gets NULL.
                 Command.Parameters.AddWithValue("@KARILGKOD", If(CObj(item.KARILGKOD), DBNull.Value))
-                Command.Parameters.AddWithValue("@KARTOPID", item.KARTOPID)
+                ' Stored under the decision's meeting, the one KararGetir reads the codes back by.
+                Command.Parameters.AddWithValue("@KARTOPID", _topId)
                 Command.ExecuteNonQuery()
             Next
         Catch ex As Exception

@@ -13,17 +13,26 @@ Public Class DatabaseTests
         sunucu.HostAyarla()
     End Sub
 
+    ''' <summary>
+    ''' A host whose connection string allows one pooled connection: a call that leaves its
+    ''' connection open makes the next one wait a second and fail.
+    ''' </summary>
+    Private Sub TekBaglantiliHavuz()
+        ObredexCommon.Islemler.Command = New SqlCommand("", New SqlConnection(sunucu.Baglanti & ";Max Pool Size=1;Connect Timeout=1"))
+    End Sub
+
     <Fact>
-    Public Sub SqlVeriGetir_FillsTypedRecords_AndAnErrorGivesEmptyOrNothing()
+    Public Sub SqlVeriGetir_FillsTypedRecords_NoRowsGiveEmptyOrNothing_AndErrorsReachTheCaller()
         Dim kullanicilar = ObredexSqlCore.sqlVeriGetirList(Of TKULDETAY)($"SELECT KULKOD,KULADI,KULFLAG FROM {Sunucu.Master}..TKULDETAY ORDER BY KULKOD")
         Assert.Equal({"A1", "B2", "C3"}, kullanicilar.Select(Function(k) k.KULKOD))
         Assert.Equal(0, kullanicilar(2).KULFLAG)
         Dim toplanti = ObredexSqlCore.sqlVeriGetirFirst(Of TOPLANTI)("SELECT * FROM TTOPLANTI WHERE TOPID=10")
         Assert.Equal(#12/1/2026#, toplanti.TOPILKTAR)
         Assert.Equal(#1/1/1900#, toplanti.TOPBASTAR)
-        Assert.Empty(ObredexSqlCore.sqlVeriGetirList(Of TOPLANTI)("SELECT * FROM TYOK"))
-        Assert.Null(ObredexSqlCore.sqlVeriGetirFirst(Of TOPLANTI)("SELECT * FROM TYOK"))
+        Assert.Empty(ObredexSqlCore.sqlVeriGetirList(Of TOPLANTI)("SELECT * FROM TTOPLANTI WHERE TOPID=-1"))
         Assert.Null(ObredexSqlCore.sqlVeriGetirFirst(Of TOPLANTI)("SELECT * FROM TTOPLANTI WHERE TOPID=-1"))
+        Assert.Throws(Of SqlException)(Function() ObredexSqlCore.sqlVeriGetirList(Of TOPLANTI)("SELECT * FROM TYOK"))
+        Assert.Throws(Of SqlException)(Function() ObredexSqlCore.sqlVeriGetirFirst(Of TOPLANTI)("SELECT * FROM TYOK"))
     End Sub
 
     <Fact>
@@ -59,9 +68,12 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub KulList_GivesActiveUsersByName()
-        Dim tablo = KulList()
-        Assert.Equal({"Ali", "Zeynep"}, tablo.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("KULADI"))))
+    Public Sub KulList_GivesActiveUsersByName_AndReleasesItsConnection()
+        TekBaglantiliHavuz()
+        For i = 1 To 2
+            Dim tablo = KulList()
+            Assert.Equal({"Ali", "Zeynep"}, tablo.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("KULADI"))))
+        Next
     End Sub
 
     <Fact>
@@ -76,6 +88,7 @@ Public Class DatabaseTests
         Assert.Equal("Plan", toplanti.TOPKONU)
         Assert.Equal(3, toplanti.TTOPTANYER.TOPYERID)
         Assert.Equal({1, 2, 3}, toplanti.TOPLANTIILG.Select(Function(i) i.TOPILGID).OrderBy(Function(i) i))
+        Assert.Null(ToplantiGetir(99))
     End Sub
 
     <Fact>
@@ -136,6 +149,7 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub Kararlar_ReplaceTheMeetingsSet_AndComeBackWithTheirCodes()
+        TekBaglantiliHavuz()
         Dim toplanti As New ObredexToplanti
         Dim ilk As New TOPKARAR With {.TOPKARTOPID = 50, .TOPKARKONU = "eski"}
         ilk.KARARILG.Add(New TOPKARARILG With {.KARILGKOD = "X", .KARTOPID = 50})
@@ -143,7 +157,8 @@ Public Class DatabaseTests
 
         Dim karar As New TOPKARAR With {.TOPKARTOPID = 50, .TOPKARKONU = "yeni", .TOPKARBASTAR = #3/1/2026#}
         karar.KARARILG.Add(New TOPKARARILG With {.KARILGKOD = "A", .KARTOPID = 50})
-        karar.KARARILG.Add(New TOPKARARILG With {.KARILGKOD = "B", .KARTOPID = 50})
+        ' A code that leaves KARTOPID unset is stored under its decision's meeting.
+        karar.KARARILG.Add(New TOPKARARILG With {.KARILGKOD = "B"})
         Dim bos As New TOPKARAR With {.TOPKARTOPID = 50, .TOPKARKONU = "kodsuz"}
         Dim sonId = toplanti.InsertKarar(New List(Of TOPKARAR) From {karar, bos}, Nothing, 50)
 
@@ -153,6 +168,12 @@ Public Class DatabaseTests
         Assert.Equal("A,B", kararlar(0).TOPKARILG)
         Assert.Equal("", kararlar(1).TOPKARILG)
         Assert.Equal(#3/1/2026#, kararlar(0).TOPKARBASTAR)
+        Assert.Equal(2, sunucu.Oku("SELECT * FROM TTOPKARARILG WHERE KARTOPID=50").Rows.Count)
+
+        ' A decision with an unset start date fails the save, and the meeting keeps its previous set.
+        Dim tarihsiz As New TOPKARAR With {.TOPKARTOPID = 50, .TOPKARBASTAR = Nothing}
+        Assert.ThrowsAny(Of Exception)(Function() toplanti.InsertKarar(New List(Of TOPKARAR) From {New TOPKARAR With {.TOPKARTOPID = 50}, tarihsiz}, Nothing, 50))
+        Assert.Equal({"yeni", "kodsuz"}, toplanti.KararGetir(50).Select(Function(k) k.TOPKARKONU))
         Assert.Equal(2, sunucu.Oku("SELECT * FROM TTOPKARARILG WHERE KARTOPID=50").Rows.Count)
     End Sub
 End Class

@@ -41,6 +41,8 @@ Friend Class Oturum
                         Gonder(Calistir(Encoding.Unicode.GetString(veri, basla, veri.Length - basla), New Dictionary(Of String, Object), False))
                     Case &H3
                         Gonder(Rpc(veri))
+                    Case &HE
+                        Gonder(Islem(veri))
                 End Select
             Loop
         Catch ex As Exception
@@ -123,6 +125,33 @@ Friend Class Oturum
 
     Private Function DosyaYolu(ad As String) As String
         Return IO.Path.Combine(klasor, ad.ToUpperInvariant() & ".db")
+    End Function
+
+    ''' <summary>
+    ''' A transaction manager request after its ALL_HEADERS: begin (5), commit (7) or rollback (8)
+    ''' on the session's SQLite connection, answered with ENVCHANGE 8, 9 or 10 and descriptor 1.
+    ''' </summary>
+    Private Function Islem(veri As Byte()) As Byte()
+        Dim istek = BitConverter.ToUInt16(veri, BitConverter.ToInt32(veri, 0))
+        Dim y As New TokenYazici
+        Try
+            Using komut = db.CreateCommand()
+                komut.CommandText = If(istek = 5, "BEGIN", If(istek = 7, "COMMIT", "ROLLBACK"))
+                komut.ExecuteNonQuery()
+            End Using
+            y.Uzunluklu(&HE3, Sub(t)
+                                  t.Bayt(CByte(istek + 3))
+                                  If istek <> 5 Then t.Bayt(0)
+                                  t.Bayt(8)
+                                  t.I64(1)
+                                  If istek = 5 Then t.Bayt(0)
+                              End Sub)
+            y.Bitti(&HFD, 0, 0)
+        Catch ex As SqliteException
+            y.Hata(ex.Message)
+            y.Bitti(&HFD, 2, 0)
+        End Try
+        Return y.Tampon.ToArray()
     End Function
 
     ''' <summary>sp_executesql: @stmt, @params, then the named values.</summary>
