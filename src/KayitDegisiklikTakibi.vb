@@ -298,8 +298,10 @@ Public NotInheritable Class KayitDegisiklikTakibi
     End Sub
 
     Private Sub FormTusBasildi(gonderen As Object, olay As KeyEventArgs)
-        ' Escape that another KeyDown handler has already handled does not close the form.
-        If olay.KeyCode = Keys.Escape AndAlso Not olay.Handled Then
+        ' Escape that another KeyDown handler has already handled does not close the form. Key
+        ' preview brings Escape here before the focused control, so while a grid cell is being
+        ' edited or an editor's popup is open, it is left to cancel that edit or close the popup.
+        If olay.KeyCode = Keys.Escape AndAlso Not olay.Handled AndAlso Not gorunumler.Any(Function(g) g.IsEditing) AndAlso Not baglananKontroller.OfType(Of PopupBaseEdit)().Any(Function(e) e.IsPopupOpen) Then
             olay.Handled = True
             olay.SuppressKeyPress = True
             anaForm.Close()

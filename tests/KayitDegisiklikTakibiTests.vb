@@ -159,7 +159,7 @@ Public Class KayitDegisiklikTakibiTests
     End Sub
 
     <Fact>
-    Public Sub Escape_ClosesTheForm_UnlessAlreadyHandled()
+    Public Sub Escape_ClosesTheForm_UnlessAlreadyHandled_OrEndingAnEditOrPopup()
         Dim baska As New Pencere
         AddHandler baska.KeyDown, Sub(s, olay) olay.Handled = True
         Dim baskaTakip As New KayitDegisiklikTakibi(baska)
@@ -168,6 +168,17 @@ Public Class KayitDegisiklikTakibiTests
         Assert.True(baska.Visible)
         baska.Dispose()
 
+        ' Key preview hands the form Escape first: a cell edit or an open popup takes it.
+        gorunum.ShowEditor()
+        form.Tus(New KeyEventArgs(Keys.Escape))
+        Assert.True(form.Visible)
+        gorunum.HideEditor()
+        Dim liste As New LookUpEdit
+        form.Controls.Add(liste)
+        liste.ShowPopup()
+        form.Tus(New KeyEventArgs(Keys.Escape))
+        Assert.True(form.Visible)
+        liste.ClosePopup()
         form.Tus(New KeyEventArgs(Keys.Escape))
         Assert.True(form.IsDisposed)
     End Sub

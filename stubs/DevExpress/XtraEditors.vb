@@ -64,8 +64,27 @@ Namespace DevExpress.XtraEditors
         End Property
     End Class
 
-    Public Class LookUpEdit
+    ''' <summary>An editor with a popup; ShowPopup opens it and ClosePopup closes it.</summary>
+    Public Class PopupBaseEdit
         Inherits BaseEdit
+
+        Protected Sub New(ozellikler As Repository.RepositoryItem)
+            MyBase.New(ozellikler)
+        End Sub
+
+        Public ReadOnly Property IsPopupOpen As Boolean
+
+        Public Sub ShowPopup()
+            _IsPopupOpen = True
+        End Sub
+
+        Public Sub ClosePopup()
+            _IsPopupOpen = False
+        End Sub
+    End Class
+
+    Public Class LookUpEdit
+        Inherits PopupBaseEdit
 
         Public Sub New()
             MyBase.New(New Repository.RepositoryItemLookUpEdit())

@@ -68,8 +68,18 @@ End Namespace
 
 Namespace DevExpress.XtraGrid.Views.Base
 
+    ''' <summary>A view of the grid; ShowEditor opens a cell editor and HideEditor cancels it.</summary>
     Public Class BaseView
         Public Property GridControl As GridControl
+        Public ReadOnly Property IsEditing As Boolean
+
+        Public Sub ShowEditor()
+            _IsEditing = True
+        End Sub
+
+        Public Sub HideEditor()
+            _IsEditing = False
+        End Sub
     End Class
 
     Public Class ViewOperationEventArgs
