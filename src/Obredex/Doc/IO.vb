@@ -24,6 +24,7 @@ Public Class IO
     ''' Auto picks the matching character-set entry point and marshals the strings to match it.
     ''' </summary>
     Private Declare Auto Function SHGetFileInfo Lib "Shell32.dll" (ByVal path As String, ByVal attributes As Integer, ByRef info As SHFILEINFO, ByVal infoSize As Integer, ByVal flags As Integer) As IntPtr
+    Private Declare Function DestroyIcon Lib "User32.dll" (ByVal handle As IntPtr) As Boolean
     ''' <summary>Dosya için Bitmap Resim Dönüştürür ve döndürür.</summary>
     ''' <param name="path">Dosya adı</param>
     ''' <returns></returns>
@@ -33,7 +34,9 @@ Public Class IO
             ' all return the InvalidFile image.
             If path = "" Then Return My.Resources.InvalidFile
             If My.Computer.FileSystem.FileExists(path) Then
-                Return GetShellIcon(path).ToBitmap()
+                Using ikon = GetShellIcon(path)
+                    Return ikon.ToBitmap()
+                End Using
             Else
                 Return My.Resources.InvalidFile
             End If
@@ -55,12 +58,17 @@ Public Class IO
             Throw New ApplicationException("Could not retrieve icon")
         End If
 
-        ' Reflection calls Icon's non-public constructor that takes a native icon handle.
+        ' Reflection calls Icon's non-public constructor that takes a native icon handle. That
+        ' Icon does not own the shell's handle, so a copy that owns its own is returned for the
+        ' caller to dispose, and the shell's handle is destroyed here.
         Dim types() As Type = {GetType(IntPtr)}
         Dim params() As Object = {info.IconHandle}
-        Return GetType(Icon).GetConstructor(
+        Using ikon As Icon = GetType(Icon).GetConstructor(
         Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
         Nothing, types, Nothing).Invoke(params)
+            GetShellIcon = CType(ikon.Clone(), Icon)
+        End Using
+        DestroyIcon(info.IconHandle)
     End Function
 End Class
 End Namespace
