@@ -4,7 +4,7 @@ Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Grid
 
-''' <summary>J19: the change tracker on a real, shown form (under Xvfb).</summary>
+''' <summary>The change tracker on a real, shown form (under Xvfb).</summary>
 Public Class KayitDegisiklikTakibiTests
     Implements IDisposable
 

@@ -2,7 +2,10 @@ Imports LanlaTro.Obredex.Doc
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>The jobs that need no database: J4, J5, J6, J12, J16, and J1's mapping rules.</summary>
+''' <summary>
+''' What needs no database: activity type codes, the lookup tables, a document's picture, a
+''' participant's state and type, whole days between dates, and the rules that map rows to records.
+''' </summary>
 Public Class RulesTests
 
     <Fact>
