@@ -26,8 +26,8 @@ Public Class TOPLANTIILG
     ''' The Integer is passed where Enum.Parse takes a string, so it becomes its digits. Enum.Parse
     ''' accepts numeric strings and returns the value even when no ToplantiState member has it.
     ''' </summary>
-    Public Function GetEnumsToplantiState(ByVal colour As Integer) As Obredex.Doc.Enums.ToplantiState
-        Return CType(System.Enum.Parse(GetType(Obredex.Doc.Enums.ToplantiState), colour, True), Obredex.Doc.Enums.ToplantiState)
+    Public Function GetEnumsToplantiState(ByVal deger As Integer) As Obredex.Doc.Enums.ToplantiState
+        Return CType(System.Enum.Parse(GetType(Obredex.Doc.Enums.ToplantiState), deger, True), Obredex.Doc.Enums.ToplantiState)
     End Function
 
     ''' <summary>
