@@ -18,14 +18,14 @@ Public Class ObredexKalibrasyon
     Public Sub LookCihaz(ByVal Con As SqlClient.SqlConnection, ByVal Catalog As String, ByVal look As LookUpEdit)
         Try
 
-            ' This local shadows the shared ClmId, so the device Id column stays visible.
+            ' These locals shadow the shared ClmId and ClmName, so the device Id column stays visible.
             Dim ClmId As LookUpColumnInfo = New LookUpColumnInfo("id", "Id")
-            Dim ClmNmae As LookUpColumnInfo = New LookUpColumnInfo("name", "Name")
+            Dim ClmName As LookUpColumnInfo = New LookUpColumnInfo("name", "Name")
             Dim ClmSeriNo As LookUpColumnInfo = New LookUpColumnInfo("serino", "Seri No")
 
             ' Columns are appended, so calling this twice on one editor adds them again.
             look.Properties.Columns.Add(ClmId)
-            look.Properties.Columns.Add(ClmNmae)
+            look.Properties.Columns.Add(ClmName)
             look.Properties.Columns.Add(ClmSeriNo)
 
             look.Properties.DataSource = New Cihaz(Con, Catalog)
@@ -173,7 +173,7 @@ Public Class ObredexKalibrasyon
     ''' </summary>
     Public Function GunHesapla(ByVal dt1 As DateTime, ByVal dt2 As DateTime) As Integer
         Try
-            Return CInt((dt2 - dt1).Days)
+            Return (dt2 - dt1).Days
         Catch ex As Exception
             Throw ex
         End Try
