@@ -1,10 +1,8 @@
 Imports System.Data
 Imports System.Data.SqlClient
 Imports ObredexCommon
-Imports System.Runtime.CompilerServices
 Imports System.Collections.Concurrent
 Imports System.Reflection
-Imports System.Linq.Expressions
 Module HelperList
     ''' <summary>
     ''' Property lists are cached per type and shared across threads, so concurrent callers can fill
@@ -38,12 +36,8 @@ Module HelperList
             ' A database null leaves the property at its default instead of failing the
             ' conversion.
             If value Is DBNull.Value Then Continue For
-            Try
-                prop.SetValue(obj, DonusturDeger(value, prop.PropertyType), Nothing)
-            Catch
-                ' A value that cannot be converted fails the read instead of leaving the default.
-                Throw
-            End Try
+            ' A value that cannot be converted fails the read instead of leaving the default.
+            prop.SetValue(obj, DonusturDeger(value, prop.PropertyType), Nothing)
         Next
         Return obj
     End Function
@@ -188,12 +182,8 @@ Public Module Islemler
     End Function
 
     Public Function KullaniciTopkatilimList() As List(Of TOPLANTIILG)
-        Dim _Liste As List(Of TOPLANTIILG)
         ' Status '0' selects the current user's pending invitations, matched on
         ' ObredexCommon.Islemler.KulKod.
-        _Liste = ObredexSqlCore.sqlVeriGetirList(Of TOPLANTIILG)($"SELECT * FROM {ObredexCommon.Islemler.SirketName}..TTOPLANTIILG WITH(NOLOCK) where TOPILGDURUM='0'  and TOPILGKULKOD='{ObredexCommon.Islemler.KulKod}'")
-
-        Return _Liste
-
+        Return ObredexSqlCore.sqlVeriGetirList(Of TOPLANTIILG)($"SELECT * FROM {ObredexCommon.Islemler.SirketName}..TTOPLANTIILG WITH(NOLOCK) where TOPILGDURUM='0'  and TOPILGKULKOD='{ObredexCommon.Islemler.KulKod}'")
     End Function
 End Module
