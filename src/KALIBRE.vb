@@ -1,5 +1,3 @@
-Imports ObredexCommon
-
 Public Class KALIBRE
     Public Property ID() As Integer = 0
     Public Property MAKKALBAKTIP() As Integer = 0
