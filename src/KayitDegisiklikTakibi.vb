@@ -32,7 +32,7 @@ Public NotInheritable Class KayitDegisiklikTakibi
         AddHandler pencere.Load, Sub() pencere.KeyPreview = True
         ' This detaches all data source handlers so the tables stop calling this tracker after
         ' the form is gone.
-        AddHandler pencere.Disposed, AddressOf ArabellekleriKapat
+        AddHandler pencere.Disposed, AddressOf KaynakAbonelikleriniKaldir
     End Sub
 
     ''' <summary>
@@ -330,7 +330,7 @@ Public NotInheritable Class KayitDegisiklikTakibi
         End Try
     End Sub
 
-    Private Sub ArabellekleriKapat(gonderen As Object, olay As EventArgs)
+    Private Sub KaynakAbonelikleriniKaldir(gonderen As Object, olay As EventArgs)
         For Each abonelik In kaynakAbonelikleri.Values
             abonelik.Invoke()
         Next
