@@ -122,10 +122,6 @@ Public Class ObredexKalibrasyon
                     Command.CommandText = "SELECT MAKKOD id,MAKADI name,MAKSERINO serino FROM " & Catalog & "..TMAKINE WITH(NOLOCK) order by MAKKOD"
                     Dim DA As New SqlClient.SqlDataAdapter(Command)
                     DA.Fill(Me)
-
-                    If Baglan.State = ConnectionState.Open Then
-                        Baglan.Close()
-                    End If
                 End Using
             Catch ex As Exception
 
@@ -153,10 +149,6 @@ Public Class ObredexKalibrasyon
                     Command.CommandText = "SELECT KULKOD id,KULADI name FROM " & MasterName & "..TKULDETAY WITH(NOLOCK) order by KULKOD"
                     Dim DA As New SqlClient.SqlDataAdapter(Command)
                     DA.Fill(Me)
-
-                    If Baglan.State = ConnectionState.Open Then
-                        Baglan.Close()
-                    End If
                 End Using
             Catch ex As Exception
 

@@ -58,10 +58,6 @@ Public Class ObredexToplanti
     Public Function InsertKarar(_kar As List(Of TOPKARAR), _Ilg As List(Of TOPKARARILG), _topId As Integer) As Integer
         Try
             Dim KarariId As Integer = 0
-            ' Baglan is a field reused across calls, so it is closed first to let Open succeed.
-            If Baglan.State = ConnectionState.Open Then
-                Baglan.Close()
-            End If
             Baglan.Open()
 
             Dim command As New SqlClient.SqlCommand()
